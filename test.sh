@@ -4,4 +4,4 @@ set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build tests/LMLabel.Tests.vbproj -nologo -v quiet
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-xvfb-run -a mono "$runner" tests/bin/Debug/net48/LMLabel.Tests.dll -noappdomain
+xvfb-run -a mono "$runner" tests/bin/Debug/net48/LMLabel.Tests.dll -noappdomain -parallel none

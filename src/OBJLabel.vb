@@ -184,6 +184,8 @@ Public Class OBJLabel
         If Panel Is Nothing Then
             Return
         End If
+        ' Mono raises no LostFocus for a focused box that is removed, so focus moves first to commit.
+        If m_edittextbox.Focused Then Panel.Focus()
         Panel.Controls.Remove(m_edittextbox)
         m_edittextbox = Nothing
 
