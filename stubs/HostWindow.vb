@@ -42,7 +42,11 @@ Public Class HostWindow
         side.Controls.Add(tabs)
         Dim tools As New ToolStrip
         tools.Items.Add("Insert heading", Nothing, Sub() InsertHeading())
+        tools.Items.Add("Duplicate", Nothing, Sub() Duplicate())
         tools.Items.Add("Heading styles", Nothing, AddressOf ribWebHeaders_Click)
+        tools.Items.Add("Open page", Nothing, Sub() AskFile(New OpenFileDialog, "Page|*.page", AddressOf OpenPage))
+        tools.Items.Add("Save page", Nothing, Sub() AskFile(New SaveFileDialog, "Page|*.page", AddressOf SavePage))
+        tools.Items.Add("Export HTML", Nothing, Sub() AskFile(New SaveFileDialog, "HTML|*.html", AddressOf ExportHtml))
         Dim status As New StatusStrip
         status.Items.Add(StatusText)
         Controls.AddRange({Page, side, tools, status})
@@ -75,6 +79,88 @@ Public Class HostWindow
         component.GetDefaultWH(w, h)
         Return AddObject(component, NextName(component), 20, 20 + 120 * Objects.Count, w, h)
     End Function
+
+    ''' <summary>A new object of the selected one's kind below it, with its level and text.</summary>
+    Public Function Duplicate() As CLMObject
+        If m_selected Is Nothing Then Return Nothing
+        Dim source = m_selected
+        Dim component = CType(Activator.CreateInstance(source.ManageObject.GetType()), CLMManageObject)
+        Dim copy = AddObject(component, NextName(component), source.XRelativeToPage, source.YRelativeToPage + source.h + 10, source.w, source.h)
+        component.CopyFrom(source.ManageObject)
+        Return copy
+    End Function
+
+    Private Sub AskFile(ByVal dialog As FileDialog, ByVal filter As String, ByVal action As Action(Of String))
+        dialog.Filter = filter
+        If dialog.ShowDialog(Me) = DialogResult.OK Then action(dialog.FileName)
+    End Sub
+
+    ''' <summary>Per object: its marker line, the host's lines (name, X, Y, W, H), the object's own lines, "}".</summary>
+    Public Sub SavePage(ByVal path As String)
+        Dim fio As New KernFileIO.KernFileIO(path, True)
+        For Each obj In Objects
+            fio.WriteString(obj.ManageObject.SetPageMarkerTag())
+            For Each value As Object In {obj.objectname, obj.XRelativeToPage, obj.YRelativeToPage, obj.w, obj.h}
+                fio.WriteString(value)
+            Next
+            obj.ManageObject.Save(fio)
+            fio.WriteString("}")
+        Next
+        fio.Close()
+    End Sub
+
+    ''' <summary>Replaces the page with the one saved in path; a damaged object and all after it are not shown.</summary>
+    Public Function OpenPage(ByVal path As String) As Boolean
+        SelectObject(Nothing)
+        Objects.Clear()
+        Page.Invalidate()
+        Dim fio As New KernFileIO.KernFileIO(path, False), line As String = ""
+        Try
+            While Not fio.AtEnd
+                fio.LoadStringW(line)
+                Dim component = NewComponent()
+                If line <> component.SetPageMarkerTag() Then Exit Try
+                Dim obj As New CLMObject(Kernel, "") With {.ManageObject = component}
+                component.Init(obj)
+                fio.LoadStringW(obj.objectname)
+                fio.LoadStringW(obj.XRelativeToPage)
+                fio.LoadStringW(obj.YRelativeToPage)
+                fio.LoadStringW(obj.w)
+                fio.LoadStringW(obj.h)
+                If Not component.Load(fio) Then Exit Try
+                fio.LoadStringW(line)
+                Objects.Add(obj)
+            End While
+            Return True
+        Catch ex As Exception When TypeOf ex Is IO.EndOfStreamException OrElse TypeOf ex Is InvalidCastException
+        Finally
+            fio.Close()
+        End Try
+        StatusText.Text = "The page is damaged: " & path
+        Return False
+    End Function
+
+    ''' <summary>A page with each object's CSS, its HTML, and its script line after the script that line uses.</summary>
+    Public Sub ExportHtml(ByVal path As String)
+        Dim fio As New KernFileIO.KernFileIO(path, True), tab As Integer
+        fio.WriteString("<html><head><style>")
+        For i = 0 To Objects.Count - 1
+            Dim o = Objects(i)
+            o.ManageObject.ExportCSSObject(fio, "{margin:0;}", "", o.objectname, i + 1, True, o.XRelativeToPage, o.YRelativeToPage, o.w, o.h)
+        Next
+        fio.WriteString("</style></head><body>")
+        For Each o In Objects
+            o.ManageObject.ExportHTMLLayoutObjectPre(fio, "", "", "", o.objectname, tab)
+        Next
+        fio.WriteString("<script>")
+        fio.WriteString("var LMObjects = [], objindex = 0;")
+        fio.WriteString("function LMDiv(id, x, y, w, h) { return document.getElementById(id); }")
+        For Each o In Objects
+            o.ManageObject.ExportToDHTML(fio, o.objectname, "'" & o.objectname & "'," & o.XRelativeToPage & "," & o.YRelativeToPage & "," & o.w & "," & o.h)
+        Next
+        fio.WriteString("</script></body></html>")
+        fio.Close()
+    End Sub
 
     Private Function HitTest(ByVal p As Point) As CLMObject
         Return Objects.LastOrDefault(Function(o) New Rectangle(o.XRelativeToPage, o.YRelativeToPage, o.w, o.h).Contains(p))
