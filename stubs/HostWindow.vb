@@ -113,7 +113,6 @@ Public Class HostWindow
     Public Function OpenPage(ByVal path As String) As Boolean
         SelectObject(Nothing)
         Objects.Clear()
-        Page.Invalidate()
         Dim fio As New KernFileIO.KernFileIO(path, False), line As String = ""
         Try
             While Not fio.AtEnd
