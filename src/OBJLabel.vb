@@ -125,6 +125,8 @@ Public Class OBJLabel
         Dim g As Graphics = Drawing.Graphics.FromHwnd(0)
 
         Dim size As Drawing.SizeF = g.MeasureString("A", font1)
+        g.Dispose()
+        font1.Dispose()
         GetEditLabelBound = New Drawing.Rectangle(m_objectwrp.XRelativeToPage - 3, m_objectwrp.YRelativeToPage, m_objectwrp.w + 3, m_objectwrp.h)
 
     End Function
@@ -187,6 +189,7 @@ Public Class OBJLabel
         ' Mono raises no LostFocus for a focused box that is removed, so focus moves first to commit.
         If m_edittextbox.Focused Then Panel.Focus()
         Panel.Controls.Remove(m_edittextbox)
+        m_edittextbox.Dispose()
         m_edittextbox = Nothing
 
     End Sub
@@ -251,6 +254,7 @@ Public Class OBJLabel
         Dim flags As TextFormatFlags = TextFormatFlags.WordBreak Or TextFormatFlags.PreserveGraphicsClipping
         Dim rect As New Rectangle(xi, yi, wi, hi)
         TextRenderer.DrawText(graf, m_text, font, rect, lf.col, Color.Transparent, flags)
+        font.Dispose()
     End Sub
 
     ''' <summary>
