@@ -312,8 +312,8 @@ Public Class OBJLabel
         If strFrameStart.Count > 0 Then
             fio.WriteString(strFrameStart)
         End If
-        ' Example: heading 2 gives <h2>text</h2>.
-        fio.WriteString("<h" & m_heading & ">" & m_text & "</h" & m_heading & ">")
+        ' Example: heading 2 gives <h2>text</h2>; the text is HTML-encoded.
+        fio.WriteString("<h" & m_heading & ">" & System.Net.WebUtility.HtmlEncode(m_text) & "</h" & m_heading & ">")
         If strFrameEnd.Count > 0 Then
             fio.WriteString(strFrameEnd)
         End If
