@@ -249,9 +249,9 @@ Public Class OBJLabel
         Dim font As Font
         lf = GetCurrentFont()
         font = lf.CreateFont()
-        ' WordBreak wraps the text to the object's width, and PreserveGraphicsClipping keeps the
-        ' caller's clip region.
-        Dim flags As TextFormatFlags = TextFormatFlags.WordBreak Or TextFormatFlags.PreserveGraphicsClipping
+        ' WordBreak wraps the text to the object's width, PreserveGraphicsClipping keeps the
+        ' caller's clip region, and NoPrefix draws an ampersand as typed.
+        Dim flags As TextFormatFlags = TextFormatFlags.WordBreak Or TextFormatFlags.PreserveGraphicsClipping Or TextFormatFlags.NoPrefix
         Dim rect As New Rectangle(xi, yi, wi, hi)
         TextRenderer.DrawText(graf, m_text, font, rect, lf.col, Color.Transparent, flags)
         font.Dispose()

@@ -51,6 +51,8 @@ Public Class OBJLabelTests
         host.Kernel.HeadingStyles(2) = "#FF0000"
         DrawInk(label, red)
         Assert.True(red)
+        label.m_text = "& "
+        Assert.True(DrawInk(label, red) > 4)
     End Sub
 
     <Fact>
