@@ -29,11 +29,7 @@ Public Class OBJLabel
     ''' </summary>
     Public Overrides Sub Init(ByVal objet As Object)
         m_privateobjectwrp = objet
-        Dim _objwrp As LMHypKernelWrp9.CLMObject = m_objectwrp
-        Dim _kerwrp As LMHypKernelWrp9.CLMKernel = m_kernel
-        ' GetKernel fills its argument ByRef, so the result is copied back into m_kernel.
-        _objwrp.GetKernel(_kerwrp)
-        m_kernel = _kerwrp
+        m_objectwrp.GetKernel(m_kernel)
         m_netcomclass = New LabelPropertyClass(m_objectwrp, Me)
 
         m_text = m_ResMan.GetString("RES_INSERTYOURTEXT")
