@@ -111,18 +111,7 @@ Public Class OBJLabel
     ''' starts 3 pixels left of the object.
     ''' </summary>
     Public Function GetEditLabelBound() As Drawing.Rectangle
-        Dim font1 As Font
-        Dim Height As Int64
-
         lf = GetCurrentFont()
-        font1 = lf.CreateFont
-        Height = lf.lfHeight
-
-        Dim g As Graphics = Drawing.Graphics.FromHwnd(0)
-
-        Dim size As Drawing.SizeF = g.MeasureString("A", font1)
-        g.Dispose()
-        font1.Dispose()
         GetEditLabelBound = New Drawing.Rectangle(m_objectwrp.XRelativeToPage - 3, m_objectwrp.YRelativeToPage, m_objectwrp.w + 3, m_objectwrp.h)
 
     End Function
