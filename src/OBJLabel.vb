@@ -294,12 +294,12 @@ Public Class OBJLabel
     End Function
     Public Overrides Function ExportHTMLLayoutObjectPre(ByVal fio As KernFileIO.KernFileIO, ByVal strFrameStart As String, ByVal strFrameEnd As String, ByVal alt As String, ByVal userid As String, ByRef tab As Integer) As Boolean
         fio.WriteString("<div id='" & userid & "'>")
-        If strFrameStart.Count > 0 Then
+        If strFrameStart.Length > 0 Then
             fio.WriteString(strFrameStart)
         End If
         ' Example: heading 2 gives <h2>text</h2>; the text is HTML-encoded.
         fio.WriteString("<h" & m_heading & ">" & System.Net.WebUtility.HtmlEncode(m_text) & "</h" & m_heading & ">")
-        If strFrameEnd.Count > 0 Then
+        If strFrameEnd.Length > 0 Then
             fio.WriteString(strFrameEnd)
         End If
         fio.WriteString("</div>")
