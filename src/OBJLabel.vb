@@ -319,13 +319,13 @@ Public Class OBJLabel
     End Function
     Public Overrides Sub ShowTabElement(ByVal tab As TabPage)
 
-        Dim LMobj As TabLabel
+        Dim labeltab As TabLabel
 
-        LMobj = New TabLabel(Me, m_objectwrp)
-        LMobj.BackColor = System.Drawing.Color.FromKnownColor(System.Drawing.KnownColor.Control)
-        LMobj.ForeColor = System.Drawing.Color.FromKnownColor(System.Drawing.KnownColor.WindowText)
-        tab.Controls.Add(LMobj)
-        LMobj.Init()
+        labeltab = New TabLabel(Me, m_objectwrp)
+        labeltab.BackColor = System.Drawing.Color.FromKnownColor(System.Drawing.KnownColor.Control)
+        labeltab.ForeColor = System.Drawing.Color.FromKnownColor(System.Drawing.KnownColor.WindowText)
+        tab.Controls.Add(labeltab)
+        labeltab.Init()
 
     End Sub
     Public Overrides Sub SetTabOptions(ByVal tab As Object)

@@ -12,10 +12,10 @@ Public Class TabLabel
         Dim sAppLanguage As String
         m_kernel.GetAppliactionLanguage(sAppLanguage)
         ' The language must contain "-", e.g. "en-US" gives lang "en" and slang "US"; without one,
-        ' a(1) throws.
-        Dim a() As String = sAppLanguage.Split("-")
-        lang = a(0)
-        slang = a(1)
+        ' parts(1) throws.
+        Dim parts() As String = sAppLanguage.Split("-")
+        lang = parts(0)
+        slang = parts(1)
         InitializeComponent()
         VBHelpers.LMInitControls(Controls, m_kernel)
     End Sub
@@ -79,8 +79,8 @@ Public Class TabLabel
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim a As Object = Application.OpenForms(0)
+        Dim mainform As Object = Application.OpenForms(0)
         ' Late-bound call; needs the first open form to expose ribWebHeaders_Click.
-        a.ribWebHeaders_Click(Nothing, Nothing)
+        mainform.ribWebHeaders_Click(Nothing, Nothing)
     End Sub
 End Class
